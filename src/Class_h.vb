@@ -116,7 +116,7 @@ Public Class Class_h
     End Function
     ''' <summary>
     ''' Rewrites the whole file as key=value lines with keys and values lowercased, setting the
-    ''' drucker entry to xwert_neu. Lines without "=" are dropped.
+    ''' entry xeintrag to xwert_neu. Lines without "=" are dropped.
     ''' </summary>
     Public Shared Function ini_schreiben(ByVal xdatei As String, ByVal xeintrag As String, ByVal xwert_neu As String) As Boolean
 
@@ -143,7 +143,7 @@ Public Class Class_h
                     ' A key that is not a valid XML name makes this throw, and the file is left
                     ' unchanged.
                     xml_attribute = xml_doc.CreateNode(Xml.XmlNodeType.Attribute, xname, "")
-                    If xname = "drucker" Then
+                    If xname = xeintrag Then
                         xname = xwert_neu
                         xdruckername_gefunden = True
                     Else
@@ -156,7 +156,7 @@ Public Class Class_h
                 End If
             End While
             If xdruckername_gefunden = False Then
-                xml_attribute = xml_doc.CreateNode(Xml.XmlNodeType.Attribute, "drucker", "")
+                xml_attribute = xml_doc.CreateNode(Xml.XmlNodeType.Attribute, xeintrag, "")
                 xml_attribute.Value = xwert_neu
                 xml_root.Attributes.Append(xml_attribute)
             End If

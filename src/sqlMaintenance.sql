@@ -1,0 +1,3 @@
+CREATE TABLE einstellungen (ID LONG PRIMARY KEY, version TEXT(255), send_mail YESNO, SMTP_Server TEXT(255), SMTP_Server_Port LONG, SMTP_SSL YESNO, mail_user TEXT(255), mail_pwd TEXT(255), SMTP_from TEXT(255), SMTP_to TEXT(255), SMTP_cc TEXT(255), Connection_Timeout LONG);
+INSERT INTO einstellungen (ID, version, send_mail, SMTP_Server_Port, SMTP_SSL, Connection_Timeout) VALUES (1, '0.10', 0, 25, 0, 1200);
+CREATE TABLE Maintenance (ID LONG PRIMARY KEY, Server TEXT(255), Instance TEXT(255), Database TEXT(255), Port LONG, WindowsAuthentication YESNO, SQL_User TEXT(255), SQL_pwd TEXT(255), active YESNO, statistic_update YESNO, index_reorganize YESNO, shrink_db YESNO);
