@@ -22,4 +22,22 @@ Public Class Class_h_form_controls
         If xcontrol.Text <> "" Then textbox_nz = xcontrol.Text
     End Function
 
+    ''' <summary>
+    ''' One step of fading a status text to white, for a timer's Tick: only the first tick waits the
+    ''' pause the caller set, then a step comes every 15 ms; at white the text is cleared and the
+    ''' timer stopped.
+    ''' </summary>
+    Public Shared Sub status_ausblenden_tick(ByVal xtimer As Timer, ByVal xstatus As Control)
+        xtimer.Interval = 15
+        Dim c As Color = xstatus.ForeColor
+        If c.R + 5 >= 255 And c.G + 5 >= 255 And c.B + 5 >= 255 Then
+            xtimer.Enabled = False
+            xstatus.Text = ""
+        Else
+            ' Opaque: under Mono a colour with alpha 0 would hide the text at the first step.
+            xstatus.ForeColor = Color.FromArgb(Math.Min(c.R + 5, 255), Math.Min(c.G + 5, 255), Math.Min(c.B + 5, 255))
+        End If
+        Application.DoEvents()
+    End Sub
+
 End Class

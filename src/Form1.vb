@@ -78,37 +78,7 @@ Public Class Form1
 
     Private Sub Timer_status_ausblenden_Tick(sender As Object, e As EventArgs) Handles Timer_status_ausblenden.Tick
         Try
-            ' Only the first tick waits the pause set by the caller; after that, each fade step
-            ' comes every 15 ms.
-            Timer_status_ausblenden.Interval = 15
-
-            Dim r As Integer = Status.ForeColor.R
-            Dim g As Integer = Status.ForeColor.G
-            Dim b As Integer = Status.ForeColor.B
-
-            ' Each tick raises every channel by 5 toward white; from red (255,0,0) that takes 50
-            ' visible steps, about 750 ms.
-            b = b + 5
-            r = r + 5
-            g = g + 5
-
-            ' On the final tick the text is cleared and the timer stopped, instead of drawing it
-            ' in white.
-            If b >= 255 And g >= 255 And r >= 255 Then
-                Timer_status_ausblenden.Enabled = False
-                Status.Text = ""
-                Application.DoEvents()
-
-                Exit Sub
-            End If
-
-            If b > 255 Then b = 255
-            If r > 255 Then r = 255
-            If g > 255 Then g = 255
-
-            ' Opaque: under Mono a colour with alpha 0 would hide the text at the first step.
-            Status.ForeColor = Color.FromArgb(r, g, b)
-            Application.DoEvents()
+            Class_h_form_controls.status_ausblenden_tick(Timer_status_ausblenden, Status)
         Catch ex As Exception
         End Try
     End Sub

@@ -12,8 +12,9 @@ Public Class ProgrammTests
             Dim verkauf As String = u.Datenbank("localhost", "Verkauf")
             Dim lager As String = u.Datenbank("localhost", "Lager")
             Dim einzeln As String = u.Datenbank("srv2/INST", "Buchhaltung")
+            u.Datenbank("localhost", "master")
             Dim mdb As String = u.Einstellungen("s.mdb",
-                "update einstellungen set send_mail = 1, SMTP_Server = '127.0.0.1', SMTP_Server_Port = " & u.SmtpPort & ", SMTP_from = 'wartung@example.org', SMTP_to = 'admin@example.org';" &
+                "update einstellungen set version = '0.09', send_mail = 1, SMTP_Server = '127.0.0.1', SMTP_Server_Port = " & u.SmtpPort & ", SMTP_from = 'wartung@example.org', SMTP_to = 'admin@example.org';" &
                 "insert into Maintenance (ID, Server, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (1, 'localhost', 'all', 1, 1, 1, 1, 1);" &
                 "insert into Maintenance (ID, Server, Instance, Database, WindowsAuthentication, SQL_User, SQL_pwd, active, statistic_update, index_reorganize, shrink_db) values (2, 'srv2', 'INST', 'Buchhaltung', 0, 'sa', 'geheim', 1, 1, 0, 0);" &
                 "insert into Maintenance (ID, Server, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (3, 'nirgendwo', 'x', 1, 1, 1, 1, 1);" &
@@ -22,8 +23,9 @@ Public Class ProgrammTests
             Dim sekunden As Double = u.ProgrammLaufen(mdb)
 
             Assert.InRange(sekunden, 14, 60)
+            Assert.Equal("0.10", Umgebung.Sqlite(Path.Combine(u.Ordner, "app", "sqlMaintenance.mdb"), "select version from einstellungen;"))
             For Each db As String In {verkauf, lager, einzeln}
-                Umgebung.Sqlite(db, "select count(*) from sqlite_stat1;")
+                Assert.Equal("Artikel|ix_name|2 1", Umgebung.Sqlite(db, "select tbl, idx, stat from sqlite_stat1;"))
             Next
             Dim mails As List(Of String) = u.Mails()
             Assert.Single(mails)
@@ -31,6 +33,7 @@ Public Class ProgrammTests
             For Each text As String In {"Verkauf (", "Lager (", "Buchhaltung (", "SQL Server does not exist", "Tabellen", "Artikel", "RecoveryModel: SIMPLE"}
                 Assert.Contains(text, mails(0))
             Next
+            Assert.DoesNotContain("master (", mails(0))
             Dim ereignisse As List(Of String) = u.Ereignisse()
             Assert.Equal(4, ereignisse.Count)
             Assert.Single(ereignisse, Function(e) e.Contains("EntryType: 1") AndAlso e.Contains("nirgendwo-x"))

@@ -52,6 +52,18 @@ Public Class RegelTests
         End Using
     End Sub
 
+    ' The report's heading names the SQL Server release of the server's major version, and
+    ' durations are short German texts.
+    <Fact>
+    Public Sub Texte_des_Berichts()
+        Assert.Equal(" - SQL Server 2019 Standard Edition", class_h_db_sql_server.server_version_text("15.00.2000", "Standard Edition"))
+        Assert.Equal(" - SQL Server 2008 Express Edition", class_h_db_sql_server.server_version_text("10.50.1600", "Express Edition"))
+        Assert.Equal(" - Version 3.40.1 Stand-in", class_h_db_sql_server.server_version_text("3.40.1", "Stand-in"))
+        Assert.Equal("45 Sek.", h_datum.sekunden_text(45))
+        Assert.Equal("1 Min. 15 Sek.", h_datum.sekunden_text(75))
+        Assert.Equal("1 Std. 2 Min.", h_datum.sekunden_text(3720))
+    End Sub
+
     ' ini_schreiben sets the entry it is given and keeps the others.
     <Fact>
     Public Sub Ini_schreiben_setzt_den_genannten_Eintrag()

@@ -17,16 +17,20 @@ Public Class Umgebung
         Directory.CreateDirectory(Ordner)
     End Sub
 
-    Public Shared Sub Sqlite(ByVal datei As String, ByVal sql As String)
+    ''' <summary>
+    ''' Runs the statements with sqlite3 on the file; what it prints.
+    ''' </summary>
+    Public Shared Function Sqlite(ByVal datei As String, ByVal sql As String) As String
         Directory.CreateDirectory(Path.GetDirectoryName(datei))
-        Dim si As New ProcessStartInfo("sqlite3", """" & datei & """") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardError = True}
+        Dim si As New ProcessStartInfo("sqlite3", """" & datei & """") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Dim p As Process = Process.Start(si)
         p.StandardInput.Write(sql)
         p.StandardInput.Close()
+        Sqlite = p.StandardOutput.ReadToEnd().Trim()
         Dim fehler As String = p.StandardError.ReadToEnd()
         p.WaitForExit()
         If p.ExitCode <> 0 Then Throw New Exception(fehler)
-    End Sub
+    End Function
 
     ''' <summary>
     ''' A settings database from the schema, with the statements added; the path.
