@@ -50,7 +50,6 @@ Public Class einstellungen
             If Class_h_internet.send_mail("", "", "", "", "SQL Maintenance: Testmail", True, "<html><body>Testmail</body></html>", False) Then
                 class_einstellungen.status_show(Me, "Testmail wurde gesendet.", False)
             Else
-                If error_description = "" Then error_description = "Die Testmail konnte nicht gesendet werden."
                 class_einstellungen.status_show(Me, error_description, True)
             End If
         Catch ex As Exception
