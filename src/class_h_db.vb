@@ -36,6 +36,9 @@ Public Class class_h_db
         End Try
     End Function
 
+    ''' <summary>
+    ''' When not silent, the error is handed on to the caller after error_description is set.
+    ''' </summary>
     Public Shared Function db_to_dt(ByVal xsql As String, ByVal xsilent As Boolean, ByVal xcaption As String) As DataTable
         db_to_dt = Nothing
         Try
@@ -45,7 +48,7 @@ Public Class class_h_db
             db_to_dt = dt
         Catch ex As Exception
             error_description = Err.Description
-            If Not xsilent Then MsgBox(Err.Description, MsgBoxStyle.Critical, If(xcaption = "", vcaption, xcaption))
+            If Not xsilent Then Throw
         End Try
     End Function
 

@@ -40,7 +40,8 @@ Public Class ProgrammTests
         End Using
     End Sub
 
-    ' J2: without a settings database the program logs it and closes itself after 5 s.
+    ' J2: without a settings database the program logs it and closes itself after 5 s; so it does,
+    ' without a message box, when the settings database holds no table einstellungen.
     <Fact>
     Public Sub Ohne_Einstellungsdatenbank_schliesst_das_Programm_nach_5_Sekunden()
         Using u As New Umgebung
@@ -48,6 +49,11 @@ Public Class ProgrammTests
 
             Assert.InRange(sekunden, 4.5, 20)
             Assert.Single(u.Ereignisse(), Function(e) e.Contains("sqlMaintenance.mdb' wurde nicht gefunden."))
+        End Using
+        Using u As New Umgebung
+            Dim mdb As String = u.Einstellungen("s.mdb", "drop table einstellungen;")
+
+            Assert.InRange(u.ProgrammLaufen(mdb), 4.5, 20)
         End Using
     End Sub
 
