@@ -5,7 +5,6 @@
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
-        Implements IDisposable
 
         Private vstate As ConnectionState = ConnectionState.Closed
 
@@ -70,10 +69,6 @@ Namespace Global.System.Data.OleDb
             vstate = ConnectionState.Closed
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
-
         ' A key of the connection string, "" when it is absent.
         Private Shared Function Value(ByVal b As System.Data.Common.DbConnectionStringBuilder, ByVal key As String) As String
             Dim v As Object = Nothing
@@ -132,7 +127,6 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbCommand
-        Implements IDisposable
 
         Public Sub New()
         End Sub
@@ -189,9 +183,6 @@ Namespace Global.System.Data.OleDb
             End Using
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
-
         Private Sub CheckOpen(ByVal method As String)
             If Connection Is Nothing Then
                 Throw New InvalidOperationException(method & ": Connection property has not been initialized.")
@@ -235,12 +226,6 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal name As String) As Object
-            Get
-                Return r.GetValue(r.GetOrdinal(name))
-            End Get
-        End Property
-
         Public ReadOnly Property FieldCount As Integer
             Get
                 Return r.FieldCount
@@ -258,10 +243,6 @@ Namespace Global.System.Data.OleDb
         Public Function GetFieldType(ByVal i As Integer) As Type
             Return r.GetFieldType(i)
         End Function
-
-        Public Sub Close()
-            r.Close()
-        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             r.Dispose()
