@@ -10,12 +10,11 @@ Public Class Form1
     Private Const vcountdown_sekunden As Integer = 10
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim c As New Class_sql_Maintenance
         Try
             ' A toggle: while the countdown runs this cancels it, otherwise it starts it again.
-            Dim c As New Class_sql_Maintenance
             c.start()
         Catch ex As Exception
-            Dim c As New Class_sql_Maintenance
             c.status_fehler_show(Err.Description, True)
         End Try
     End Sub
