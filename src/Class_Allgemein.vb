@@ -32,7 +32,10 @@ Public Class Class_Allgemein
 
         ' Setting Region clips the window to the path, so the cut-off corners are neither drawn
         ' nor receive mouse input.
+        Dim old_region As Region = f.Region
         f.Region = New Region(roundedRect)
+        If Not IsNothing(old_region) Then old_region.Dispose()
+        roundedRect.Dispose()
         ' Pixels painted WhiteSmoke become see-through, which is why the two corner squares below
         ' are filled with WhiteSmoke.
         f.TransparencyKey = System.Drawing.Color.WhiteSmoke
@@ -55,11 +58,13 @@ Public Class Class_Allgemein
         Dim lgb As New LinearGradientBrush(rect, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Vertical)
         ' The shadow strips are voffset_schatten wide and are filled plain DarkGray.
         e.Graphics.FillRectangle(Brushes.DarkGray, rect)
+        lgb.Dispose()
 
         ' rechts v
         rect = New Rectangle(f.Width - voffset_schatten, voffset_schatten, f.Width, f.Height)
         lgb = New LinearGradientBrush(rect, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Horizontal)
         e.Graphics.FillRectangle(Brushes.DarkGray, rect)
+        lgb.Dispose()
 
 
     End Sub

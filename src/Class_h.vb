@@ -175,6 +175,7 @@ Public Class Class_h
             Next
             sw.Close()
             fs.Close()
+            ini_schreiben = True
             Exit Function
 
         Catch ex As Exception

@@ -52,6 +52,7 @@ Public Class Einstellungen_Maintenance
         Dim c1 As Control
         Dim class_einstellungen As New Class_einstellungen
         Dim entry_id As Long
+        Dim entry_inserted As Boolean = False
 
         ' Clears any earlier message so a stale error is not left showing if validation passes.
         class_einstellungen.Maintenance_status_show("", False)
@@ -136,6 +137,7 @@ Public Class Einstellungen_Maintenance
                     class_einstellungen.Maintenance_status_show(error_description, True)
                     Exit Sub
                 End If
+                entry_inserted = True
             End If
 
             error_description = ""
@@ -178,6 +180,7 @@ Public Class Einstellungen_Maintenance
                 class_einstellungen.Maintenance_status_show(error_description, True)
                 Exit Sub
             End If
+            entry_inserted = False
 
             class_einstellungen.Maintenance_status_show("Eintrag wurde gespeichert.", False)
             ' The status is faded out later by the timer, and this form closes right after.
@@ -189,6 +192,17 @@ Public Class Einstellungen_Maintenance
         Catch ex As Exception
             err_txt = Err.Description
             class_einstellungen.Maintenance_status_show(err_txt, True)
+        Finally
+            ' A new entry whose values could not be stored is removed again, so no row with only
+            ' its ID stays behind and a retry inserts it anew.
+            If entry_inserted Then
+                Try
+                    Dim cmd As New OleDb.OleDbCommand("delete from Maintenance where ID = ?", v_db)
+                    cmd.Parameters.AddWithValue("@ID", entry_id)
+                    cmd.ExecuteNonQuery()
+                Catch ex As Exception
+                End Try
+            End If
         End Try
 
     End Sub
@@ -267,6 +281,7 @@ Public Class Einstellungen_Maintenance
         ' the 736 px client width, so they always span the full form.
         formGraphics.DrawLine(myPen, 0, 380, 900, 380)
         formGraphics.DrawLine(myPen, 0, 35, 900, 35)
+        myPen.Dispose()
     End Sub
 
     Private Sub Database_Determine_Click(sender As Object, e As EventArgs) Handles Database_Determine.Click

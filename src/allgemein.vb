@@ -298,7 +298,7 @@ Module allgemein
                     End If
 
 
-                    Dim vconnectionstring As String = ConnectionString(2, vserver, vinstance, vdatabase, vSQLuser, vSQLpwd)
+                    Dim vconnectionstring As String = ConnectionString(2, vserver, vinstance, vdatabase, vSQLuser, vSQLpwd, vport)
 
                     Dim v_db_sqlserver As New OleDbConnection
                     v_db_sqlserver.ConnectionString = vconnectionstring
@@ -408,6 +408,8 @@ Module allgemein
                             dt_Maintenance.Rows(i).Item("message") = "Ermitteln der Datenbanken fehlgeschlagen : " & Err.Description & ")"
                             dt_Maintenance.AcceptChanges()
                             v_db_sqlserver.Close()
+                            ' The ALL row is kept with its error, as after a failed connection.
+                            Continue For
                         End Try
 
                         dt_Maintenance.Rows(i).Delete()
@@ -534,7 +536,7 @@ Module allgemein
 
         Dim start_time As Date = Date.Now
 
-        Dim vconnectionstring As String = ConnectionString(2, vserver, vinstance, vdatabase, vSQLuser, vSQLpwd)
+        Dim vconnectionstring As String = ConnectionString(2, vserver, vinstance, vdatabase, vSQLuser, vSQLpwd, vport)
 
         Dim v_db_sqlserver As New OleDbConnection
         v_db_sqlserver.ConnectionString = vconnectionstring
@@ -558,7 +560,7 @@ Module allgemein
         Try
             ' A missing product name only affects the mail heading, so failing to read it does not
             ' mark the row.
-            dt_Maintenance.Rows(xrow).Item("Productname") = server_productname(vserver, vinstance, vSQLuser, vSQLpwd)
+            dt_Maintenance.Rows(xrow).Item("Productname") = server_productname(vserver, vinstance, vport, vSQLuser, vSQLpwd)
         Catch ex2 As Exception
         End Try
 
@@ -573,7 +575,7 @@ Module allgemein
         ' dt_table stays empty and both loops run zero times.
         If dt_Maintenance.Rows(xrow).Item("statistic_update") = True Or _
            dt_Maintenance.Rows(xrow).Item("index_reorganize") = True Then
-            dt_table = list_tables(vserver, vinstance, vdatabase, vSQLuser, vSQLpwd)
+            dt_table = list_tables(vserver, vinstance, vport, vdatabase, vSQLuser, vSQLpwd)
         End If
 
 
@@ -605,7 +607,7 @@ Module allgemein
                         End If
                         c_sql_m.status_fehler_show("Index reorganisieren Tabelle '" & vtab_name & "'", False)
 
-                        dt_index = list_index(vserver, vinstance, vdatabase, vtable_name, vSQLuser, vSQLpwd)
+                        dt_index = list_index(vserver, vinstance, vport, vdatabase, vtable_name, vSQLuser, vSQLpwd)
 
                         If Not IsNothing(dt_index) Then
                             For ii As Integer = 0 To dt_index.Rows.Count - 1
@@ -753,19 +755,19 @@ Module allgemein
         End Try
 
         Try
-            dt_Maintenance.Rows(xrow).Item("Log_size") = log_size(vserver, vinstance, vdatabase, vSQLuser, vSQLpwd)
+            dt_Maintenance.Rows(xrow).Item("Log_size") = log_size(vserver, vinstance, vport, vdatabase, vSQLuser, vSQLpwd)
         Catch ex2 As Exception
         End Try
 
         Try
-            dt_Maintenance.Rows(xrow).Item("RecoveryModel") = RecoveryModel(vserver, vinstance, vdatabase, vSQLuser, vSQLpwd)
+            dt_Maintenance.Rows(xrow).Item("RecoveryModel") = RecoveryModel(vserver, vinstance, vport, vdatabase, vSQLuser, vSQLpwd)
         Catch ex2 As Exception
         End Try
 
         Dim dt_table_size As New DataTable
         c_sql_m.status_fehler_show("Größe ermitteln (Tabellen)", False)
         Try
-            dt_table_size = list_tables_with_size(vserver, vinstance, vdatabase, vSQLuser, vSQLpwd)
+            dt_table_size = list_tables_with_size(vserver, vinstance, vport, vdatabase, vSQLuser, vSQLpwd)
 
 
             ' Sizes from every processed database build up in the shared dt_database_tables.
@@ -870,8 +872,8 @@ Module allgemein
                 ' A heading is written only when the server differs from the previous row. One
                 ' server's databases are therefore grouped only where they sit next to each other,
                 ' and rows from an ALL expansion were appended at the end of dt_Maintenance.
-                If dr.Item("server") <> last_server Then
-                    last_server = dr.Item("server")
+                If dr.Item("server").ToString <> last_server Then
+                    last_server = dr.Item("server").ToString
                     v_server = last_server
                     Select Case LCase(v_server)
                         Case "localhost"
@@ -882,6 +884,7 @@ Module allgemein
                     v_html = v_html & "<h1>" & v_server
                     If Not IsDBNull(dr.Item("version")) Then
                         v_version = dr.Item("version")
+                        v_productname = ""
                         If Not IsDBNull(dr.Item("productname")) Then
                             v_productname = dr.Item("productname")
                         End If
@@ -997,7 +1000,7 @@ Module allgemein
                     v_dv_tables.Table = dt_database_tables
                     ' Column names in the filter and sort are matched ignoring case, so "size"
                     ' sorts by the Size column.
-                    v_dv_tables.RowFilter = "Server = '" & dr.Item("server") & "' AND Datenbank = '" & dr.Item("database") & "'"
+                    v_dv_tables.RowFilter = "Server = '" & Replace(dr.Item("server").ToString, "'", "''") & "' AND Datenbank = '" & Replace(dr.Item("database").ToString, "'", "''") & "'"
                     v_dv_tables.Sort = "size DESC"
 
                     If v_dv_tables.Count > 0 Then

@@ -38,6 +38,7 @@ Public Class Class_h_print
                 objPrinter.SetDefaultPrinter()
             Next
         Catch ex As Exception
+            error_description = Err.Description
         End Try
     End Sub
 

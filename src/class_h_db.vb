@@ -5,17 +5,19 @@
 Public Class class_h_db
 
     ''' <summary>
-    ''' Typ 1 is the Jet settings database v_db_name, typ 2 a SQL Server (server\instance, catalog,
-    ''' integrated security when no user is given).
+    ''' Typ 1 is the Jet settings database v_db_name, typ 2 a SQL Server (server\instance,port,
+    ''' catalog, integrated security when no user is given).
     ''' </summary>
     Public Shared Function ConnectionString(ByVal xtyp As Integer, Optional ByVal xserver As String = "", Optional ByVal xinstance As String = "",
-                                            Optional ByVal xdatabase As String = "", Optional ByVal xuser As String = "", Optional ByVal xpwd As String = "") As String
+                                            Optional ByVal xdatabase As String = "", Optional ByVal xuser As String = "", Optional ByVal xpwd As String = "",
+                                            Optional ByVal xport As String = "") As String
         If xtyp = 1 Then
             ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & v_db_name
             Exit Function
         End If
         ConnectionString = "Provider=SQLOLEDB;Data Source=" & xserver
         If xinstance <> "" Then ConnectionString = ConnectionString & "\" & xinstance
+        If xport <> "" Then ConnectionString = ConnectionString & "," & xport
         ConnectionString = ConnectionString & ";Initial Catalog=" & xdatabase
         If xuser = "" Then
             ConnectionString = ConnectionString & ";Integrated Security=SSPI"

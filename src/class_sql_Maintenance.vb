@@ -1,4 +1,7 @@
 Public Class Class_sql_Maintenance
+    ' One tooltip for Button1 across all calls of start, so its text follows the button.
+    Private Shared toolTip1 As New ToolTip()
+
     Public Sub status_ausblenden(xsekunden As Integer)
         ' Seconds become milliseconds, so 3 gives 3000. Timer intervals below 1 are rejected, so
         ' xsekunden must be at least 1.
@@ -33,7 +36,6 @@ Public Class Class_sql_Maintenance
     ''' </summary>
     Public Sub start()
         f.Timer_Abbruch.Enabled = False
-        Dim toolTip1 As New ToolTip()
         If f.Timer_Maintenance_start.Enabled Then
             status_show("", False)
             f.Timer_Maintenance_start.Enabled = False

@@ -1,7 +1,8 @@
 ' Stands in for a SQL Server reached through OleDb's SQLOLEDB provider.
 ' The folder named by SQL_SERVER_STANDIN_DIR holds one folder per server (an instance is a
-' folder inside it), and each database is an SQLite file <database>.mdf there. Only the
-' statements the program sends are carried out, with SQLite doing the work; others throw.
+' folder inside it; a port other than 1433 ends the folder name, "srv,1444" is srv_1444), and
+' each database is an SQLite file <database>.mdf there. Only the statements the program sends
+' are carried out, with SQLite doing the work; others throw.
 Namespace Global.System.Data.OleDb
 
     Friend NotInheritable Class SqlServerStandIn
@@ -17,6 +18,8 @@ Namespace Global.System.Data.OleDb
         Friend Shared Sub Open(ByVal conn As OleDbConnection, ByVal dataSource As String, ByVal database As String)
             Dim root As String = Environment.GetEnvironmentVariable("SQL_SERVER_STANDIN_DIR")
             Dim folder As String = ""
+            ' 1433 is the default port: "srv,1433" is the server srv. SQLite takes no "," in a path.
+            dataSource = System.Text.RegularExpressions.Regex.Replace(dataSource, ",\s*1433$", "").Replace(",", "_")
             If Not String.IsNullOrEmpty(root) AndAlso dataSource <> "" Then
                 folder = System.IO.Path.Combine(root, dataSource.Replace("\", "/"))
             End If

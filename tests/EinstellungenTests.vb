@@ -109,6 +109,14 @@ Public Class EinstellungenTests
         Assert.Equal(True, dt.Rows(0).Item("WindowsAuthentication"))
         Assert.Equal(True, dt.Rows(0).Item("shrink_db"))
         Assert.Equal(5L, f_einstellungen.Maintenance_datagridview.SelectedRows(0).Cells("ID").Value)
+
+        ' A column without a field in the dialog makes the save fail: no row with only an ID stays.
+        Umgebung.Sqlite(v_db_name, "alter table Maintenance add column Bemerkung TEXT;")
+        f_einstellungen.backup_new_btn.PerformClick()
+        f_einstellungen_Maintenance.save_btn.PerformClick()
+        f_einstellungen_Maintenance.save_btn.PerformClick()
+        Assert.Equal("Das Feld 'Bemerkung' wurde nicht gefunden.", f_einstellungen_Maintenance.status.Text)
+        Assert.Equal(2L, Wert("select count(*) from Maintenance"))
     End Sub
 
     ' J9: a double click on a row opens it with its radio buttons set, and the change is saved.

@@ -3,8 +3,8 @@
 ''' </summary>
 Public Class ProgrammTests
 
-    ' J1, J4, J5: countdown, the run over every active entry, one event log entry per row, the
-    ' report mail, then the program closes itself.
+    ' J1, J4, J5: countdown, the run over every active entry (one on another port, one without a
+    ' server), one event log entry per row, the report mail, then the program closes itself.
     <Fact>
     Public Sub Lauf_wartet_jede_Datenbank_und_meldet_per_Mail()
         Using u As New Umgebung
@@ -13,29 +13,32 @@ Public Class ProgrammTests
             Dim lager As String = u.Datenbank("localhost", "Lager")
             Dim einzeln As String = u.Datenbank("srv2/INST", "Buchhaltung")
             u.Datenbank("localhost", "master")
+            Dim archiv As String = u.Datenbank("localhost_1444", "Archiv")
             Dim mdb As String = u.Einstellungen("s.mdb",
                 "update einstellungen set version = '0.09', send_mail = 1, SMTP_Server = '127.0.0.1', SMTP_Server_Port = " & u.SmtpPort & ", SMTP_from = 'wartung@example.org', SMTP_to = 'admin@example.org';" &
                 "insert into Maintenance (ID, Server, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (1, 'localhost', 'all', 1, 1, 1, 1, 1);" &
                 "insert into Maintenance (ID, Server, Instance, Database, WindowsAuthentication, SQL_User, SQL_pwd, active, statistic_update, index_reorganize, shrink_db) values (2, 'srv2', 'INST', 'Buchhaltung', 0, 'sa', 'geheim', 1, 1, 0, 0);" &
                 "insert into Maintenance (ID, Server, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (3, 'nirgendwo', 'x', 1, 1, 1, 1, 1);" &
-                "insert into Maintenance (ID, Server, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (4, 'localhost', 'Lager', 1, 0, 1, 1, 1);")
+                "insert into Maintenance (ID, Server, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (4, 'localhost', 'Lager', 1, 0, 1, 1, 1);" &
+                "insert into Maintenance (ID, Server, Database, Port, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (5, 'localhost', 'Archiv', 1444, 1, 1, 1, 1, 1);" &
+                "insert into Maintenance (ID, Database, WindowsAuthentication, active, statistic_update, index_reorganize, shrink_db) values (6, 'y', 1, 1, 1, 1, 1);")
 
             Dim sekunden As Double = u.ProgrammLaufen(mdb)
 
             Assert.InRange(sekunden, 14, 60)
             Assert.Equal("0.10", Umgebung.Sqlite(Path.Combine(u.Ordner, "app", "sqlMaintenance.mdb"), "select version from einstellungen;"))
-            For Each db As String In {verkauf, lager, einzeln}
+            For Each db As String In {verkauf, lager, einzeln, archiv}
                 Assert.Equal("Artikel|ix_name|2 1", Umgebung.Sqlite(db, "select tbl, idx, stat from sqlite_stat1;"))
             Next
             Dim mails As List(Of String) = u.Mails()
             Assert.Single(mails)
             Assert.Contains("Subject: SQL Maintenance: FEHLER", mails(0))
-            For Each text As String In {"Verkauf (", "Lager (", "Buchhaltung (", "SQL Server does not exist", "Tabellen", "Artikel", "RecoveryModel: SIMPLE"}
+            For Each text As String In {"Verkauf (", "Lager (", "Buchhaltung (", "SQL Server does not exist", "Kein Server definiert", "Tabellen", "Artikel", "RecoveryModel: SIMPLE"}
                 Assert.Contains(text, mails(0))
             Next
             Assert.DoesNotContain("master (", mails(0))
             Dim ereignisse As List(Of String) = u.Ereignisse()
-            Assert.Equal(4, ereignisse.Count)
+            Assert.Equal(6, ereignisse.Count)
             Assert.Single(ereignisse, Function(e) e.Contains("EntryType: 1") AndAlso e.Contains("nirgendwo-x"))
         End Using
     End Sub

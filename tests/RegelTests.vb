@@ -64,15 +64,15 @@ Public Class RegelTests
         Assert.Equal("1 Std. 2 Min.", h_datum.sekunden_text(3720))
     End Sub
 
-    ' ini_schreiben sets the entry it is given and keeps the others.
+    ' ini_schreiben sets the entry it is given, keeps the others and reports success.
     <Fact>
     Public Sub Ini_schreiben_setzt_den_genannten_Eintrag()
         Using u As New Umgebung
             Dim ini As String = Path.Combine(u.Ordner, "a.ini")
             File.WriteAllText(ini, "drucker=pdf" & vbLf & "server=alt" & vbLf)
 
-            Class_h.ini_schreiben(ini, "Server", "neu")
-            Class_h.ini_schreiben(ini, "port", "1433")
+            Assert.True(Class_h.ini_schreiben(ini, "Server", "neu"))
+            Assert.True(Class_h.ini_schreiben(ini, "port", "1433"))
 
             Assert.Equal("pdf", Class_h.ini_einlesen(ini, "drucker"))
             Assert.Equal("neu", Class_h.ini_einlesen(ini, "server"))
