@@ -74,7 +74,7 @@ Public Class Class_einstellungen
             End If
             ' Must run after the radio buttons are set, because it enables fields from their
             ' state.
-            einstelllungen_Maintenance_view()
+            einstellungen_Maintenance_view()
             f_einstellungen_Maintenance.Show()
         End With
     End Sub
@@ -82,7 +82,7 @@ Public Class Class_einstellungen
     ''' User and password can only be edited for SQL login. The database box can only be edited when
     ''' a single database is chosen.
     ''' </summary>
-    Sub einstelllungen_Maintenance_view()
+    Sub einstellungen_Maintenance_view()
         Try
 
             If f_einstellungen_Maintenance.Anmeldung_windows_rb.Checked Then

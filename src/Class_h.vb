@@ -130,7 +130,7 @@ Public Class Class_h
             Dim xml_doc As New Xml.XmlDocument
             Dim xml_root As Xml.XmlNode
             Dim xml_attribute As Xml.XmlNode
-            Dim xdruckername_gefunden As Boolean = False
+            Dim xeintrag_gefunden As Boolean = False
             ' The element only collects the entries in order, as attributes.
             xml_root = xml_doc.CreateNode(Xml.XmlNodeType.Element, "ScheissXML", "")
 
@@ -145,7 +145,7 @@ Public Class Class_h
                     xml_attribute = xml_doc.CreateNode(Xml.XmlNodeType.Attribute, xname, "")
                     If xname = xeintrag Then
                         xname = xwert_neu
-                        xdruckername_gefunden = True
+                        xeintrag_gefunden = True
                     Else
                         xname = Mid(xline, xpos + 1)
                     End If
@@ -155,7 +155,7 @@ Public Class Class_h
                     xml_root.Attributes.Append(xml_attribute)
                 End If
             End While
-            If xdruckername_gefunden = False Then
+            If xeintrag_gefunden = False Then
                 xml_attribute = xml_doc.CreateNode(Xml.XmlNodeType.Attribute, xeintrag, "")
                 xml_attribute.Value = xwert_neu
                 xml_root.Attributes.Append(xml_attribute)

@@ -10,7 +10,7 @@ Public Class Einstellungen_Maintenance
             ' checked, and also when code sets the value. The Focused test refreshes the view only
             ' for the button the user actually clicked.
             If Anmeldung_windows_rb.Focused Then
-                class_einstellungen.einstelllungen_Maintenance_view()
+                class_einstellungen.einstellungen_Maintenance_view()
             End If
         Catch ex As Exception
         End Try
@@ -20,17 +20,17 @@ Public Class Einstellungen_Maintenance
         Try
             Dim class_einstellungen As New Class_einstellungen
             If Anmeldung_user_rb.Focused Then
-                class_einstellungen.einstelllungen_Maintenance_view()
+                class_einstellungen.einstellungen_Maintenance_view()
             End If
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub Database_rb_CheckedChanged_1(sender As Object, e As EventArgs) Handles Database_rb.CheckedChanged
+    Private Sub Database_rb_CheckedChanged(sender As Object, e As EventArgs) Handles Database_rb.CheckedChanged
         Try
             Dim class_einstellungen As New Class_einstellungen
             If Database_rb.Focused Then
-                class_einstellungen.einstelllungen_Maintenance_view()
+                class_einstellungen.einstellungen_Maintenance_view()
             End If
         Catch ex As Exception
         End Try
@@ -40,7 +40,7 @@ Public Class Einstellungen_Maintenance
         Try
             Dim class_einstellungen As New Class_einstellungen
             If Database_all_rb.Focused Then
-                class_einstellungen.einstelllungen_Maintenance_view()
+                class_einstellungen.einstellungen_Maintenance_view()
             End If
         Catch ex As Exception
         End Try
@@ -274,7 +274,7 @@ Public Class Einstellungen_Maintenance
 
     End Sub
 
-    Private Sub Einstellungen_backup_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub Einstellungen_Maintenance_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Dim myPen As New Pen(Drawing.Color.DarkGray, 1)
         Dim formGraphics As Drawing.Graphics = e.Graphics
         ' Separator lines above the input area and above the buttons. The 900 px length exceeds

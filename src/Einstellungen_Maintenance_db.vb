@@ -11,7 +11,7 @@ Public Class Einstellungen_Maintenance_db
             ' Setting the radio button from code does not refresh the entry dialog (its handler
             ' only reacts to a focused button), so the view is refreshed here.
             f_einstellungen_Maintenance.Database_rb.Checked = True
-            class_einstellungen.einstelllungen_Maintenance_view()
+            class_einstellungen.einstellungen_Maintenance_view()
             Me.Close()
         Catch ex As Exception
             class_einstellungen.status_show(f_einstellungen_Maintenance, Err.Description, True)

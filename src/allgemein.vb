@@ -582,7 +582,7 @@ Module allgemein
         ' Indexes are reorganized before statistics are refreshed, because REORGANIZE does not
         ' update statistics itself.
         If dt_Maintenance.Rows(xrow).Item("index_reorganize") = True Then
-            Dim time_start_index_reorgznize As Date = Date.Now
+            Dim time_start_index_reorganize As Date = Date.Now
             Dim counter As Integer = 0
 
 
@@ -652,10 +652,10 @@ Module allgemein
                 v_db_sqlserver.Close()
                 Exit Sub
             End Try
-            Dim dauer_index_reorgznize As TimeSpan = Date.Now.Subtract(time_start_index_reorgznize)
+            Dim dauer_index_reorganize As TimeSpan = Date.Now.Subtract(time_start_index_reorganize)
             ' Durations are stored as whole seconds. CInt rounds half to even, so 12.5 s becomes
             ' 12 and 13.5 s becomes 14.
-            dt_Maintenance.Rows(xrow).Item("index_reorganize_dauer") = CInt(dauer_index_reorgznize.TotalSeconds)
+            dt_Maintenance.Rows(xrow).Item("index_reorganize_dauer") = CInt(dauer_index_reorganize.TotalSeconds)
             dt_Maintenance.Rows(xrow).Item("index_reorganize_anz") = counter
         End If
 
