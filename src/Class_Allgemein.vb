@@ -55,16 +55,12 @@ Public Class Class_Allgemein
 
         ' unten h 
         rect = New Rectangle(voffset_schatten, f.Height - voffset_schatten, f.Width, f.Height)
-        Dim lgb As New LinearGradientBrush(rect, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Vertical)
         ' The shadow strips are voffset_schatten wide and are filled plain DarkGray.
         e.Graphics.FillRectangle(Brushes.DarkGray, rect)
-        lgb.Dispose()
 
         ' rechts v
         rect = New Rectangle(f.Width - voffset_schatten, voffset_schatten, f.Width, f.Height)
-        lgb = New LinearGradientBrush(rect, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Horizontal)
         e.Graphics.FillRectangle(Brushes.DarkGray, rect)
-        lgb.Dispose()
 
 
     End Sub

@@ -20,7 +20,6 @@ Public Class Class_h
         shell_run_short = False
 
         Try
-            Dim xprozess As New Process
             ' A single path passed to Process.Start runs through the shell, so documents open in
             ' their associated program. It does not wait for the program.
             Process.Start(xprogramm)

@@ -360,7 +360,6 @@ Public Class Einstellungen_Maintenance
             Me.Cursor = Cursors.WaitCursor
             Application.DoEvents()
 
-            Dim db_command As New OleDb.OleDbCommand
             Try
                 Dim dt As New DataTable
 

@@ -225,7 +225,6 @@ Module allgemein
             ' Rows still marked ALL here are ones whose expansion failed; they keep their error
             ' and get no maintenance.
             If LCase(nz(dt_Maintenance, i, "Database", "ALL")) <> "all" Then
-                Dim r = dt_Maintenance.Rows(i)
                 Maintenance_01(i)
             End If
         Next
@@ -315,9 +314,6 @@ Module allgemein
                         dt_Maintenance.AcceptChanges()
                         v_db_sqlserver.Close()
                     End Try
-
-
-                    Dim cmndsql = New OleDbCommand
 
 
                     Try
@@ -500,7 +496,7 @@ Module allgemein
             If IsDBNull(dt_Maintenance.Rows(xrow).Item("SQL_User")) Then
                 dt_Maintenance.Rows(xrow).Item("error") = True
                 verror_msg = "Keine SQL-User definiert (Eintrag " & xrow + 1 & ")"
-                dt_Maintenance.Rows(xrow).Item("message") = "Keine SQL-User definiert (Eintrag " & xrow + 1 & ")"
+                dt_Maintenance.Rows(xrow).Item("message") = verror_msg
                 c_sql_m.status_fehler_show(verror_msg, True)
                 dt_Maintenance.AcceptChanges()
                 Exit Sub
@@ -567,7 +563,6 @@ Module allgemein
 
         Dim cmndsql = New OleDbCommand
         Dim reader_server As OleDbDataReader
-        Dim dt As New DataTable
         Dim dt_table As New DataTable
 
 
@@ -623,7 +618,7 @@ Module allgemein
                                     ' on its own, not to the whole step.
                                     cmndsql.CommandTimeout = vCommandTimeout
                                     cmndsql.CommandText = "ALTER INDEX [" & Replace(dt_index.Rows(ii).Item("index_name").ToString, "]", "]]") & "] ON " & vtable_name & " REORGANIZE WITH ( LOB_COMPACTION = ON )"
-                                    reader_server = cmndsql.ExecuteScalar
+                                    cmndsql.ExecuteScalar()
 
                                 Catch ex2 As Exception
                                     ' The first failed index ends the whole row. Statistics,
@@ -685,7 +680,7 @@ Module allgemein
                         cmndsql.CommandType = CommandType.Text
                         cmndsql.CommandTimeout = vCommandTimeout
                         cmndsql.CommandText = "UPDATE STATISTICS " & vtable_name & " WITH FULLSCAN"
-                        reader_server = cmndsql.ExecuteScalar
+                        cmndsql.ExecuteScalar()
 
                     Catch ex2 As Exception
                         dt_Maintenance.Rows(xrow).Item("error") = True
@@ -812,7 +807,6 @@ Module allgemein
 
     Public Sub create_eventlog()
 
-        Dim dv As New DataView
         ' Each row has its own Try, so one unreadable row does not stop the entries for the rest.
         For i = 0 To dt_Maintenance.Rows.Count - 1
             Try
@@ -836,7 +830,6 @@ Module allgemein
     Public Function create_mail() As Boolean
 
         create_mail = False
-        Dim dv As New DataView
 
         Dim c_sql_m As New Class_sql_Maintenance
 
@@ -937,24 +930,20 @@ Module allgemein
                 Else
 
                     If Not IsDBNull(dr.Item("dauer")) Then
-                        Dim d As String
                         v_html = v_html & v_style_font_OK
                         Try
-                            d = sekunden_text(dr.Item("dauer"))
-                            v_html = v_html & "Dauer: " & d
+                            v_html = v_html & "Dauer: " & sekunden_text(dr.Item("dauer"))
                         Catch ex2 As Exception
                         End Try
                         v_html = v_html & "</span><br>"
                     End If
 
                     If dr.Item("index_reorganize") = True Then
-                        Dim d As String
                         v_html = v_html & v_style_font_OK
                         v_html = v_html & "Indizes reorganisieren (" & dr.Item("index_reorganize_anz") & " Indizes, "
                         If Not IsDBNull(dr.Item("index_reorganize_dauer")) Then
                             Try
-                                d = sekunden_text(dr.Item("index_reorganize_dauer"))
-                                v_html = v_html & "Dauer: " & d
+                                v_html = v_html & "Dauer: " & sekunden_text(dr.Item("index_reorganize_dauer"))
                             Catch ex2 As Exception
                             End Try
                         End If
@@ -963,13 +952,11 @@ Module allgemein
                     End If
 
                     If dr.Item("statistic_update") = True Then
-                        Dim d As String
                         v_html = v_html & v_style_font_OK
                         v_html = v_html & "Statistiken updaten (" & dr.Item("statistic_update_anz") & " Tabellen, "
                         If Not IsDBNull(dr.Item("statistic_update_dauer")) Then
                             Try
-                                d = sekunden_text(dr.Item("statistic_update_dauer"))
-                                v_html = v_html & "Dauer: " & d
+                                v_html = v_html & "Dauer: " & sekunden_text(dr.Item("statistic_update_dauer"))
                             Catch ex2 As Exception
                             End Try
                         End If
@@ -978,13 +965,11 @@ Module allgemein
                     End If
 
                     If dr.Item("shrink_db") = True Then
-                        Dim d As String
                         v_html = v_html & v_style_font_OK
                         v_html = v_html & "Datenbank verkleinern ("
                         If Not IsDBNull(dr.Item("shrink_db_dauer")) Then
                             Try
-                                d = sekunden_text(dr.Item("shrink_db_dauer"))
-                                v_html = v_html & "Dauer: " & d
+                                v_html = v_html & "Dauer: " & sekunden_text(dr.Item("shrink_db_dauer"))
                             Catch ex2 As Exception
                             End Try
                         End If

@@ -12,14 +12,12 @@ Public Class Class_h_print
     Public Shared Function printer_get_default() As String
         printer_get_default = ""
 
-        Dim strText As String
         Dim strComputer As String = "."
 
         Dim Objwmi = GetObject("winmgmts:" + "{impersonationLevel=impersonate}!\\" + strComputer + "\root\cimv2")
         Dim objPrinters As Object = Objwmi.ExecQuery("Select * from Win32_Printer where default = true")
         For Each objPrinter As Object In objPrinters
-            strText = objPrinter.name
-            printer_get_default = strText
+            printer_get_default = objPrinter.name
         Next
     End Function
 
