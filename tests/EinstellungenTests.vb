@@ -39,7 +39,7 @@ Public Class EinstellungenTests
         Wert = class_h_db.db_to_dt(sql, True, "").Rows(0).Item(0)
     End Function
 
-    ' J6: the stored settings in the window, send_mail enables the mail fields, Speichern stores.
+    ' The stored settings in the window, send_mail enables the mail fields, Speichern stores.
     <Fact>
     Public Sub Einstellungen_oeffnen_aendern_speichern()
         Assert.True(f_einstellungen.Visible)
@@ -60,7 +60,7 @@ Public Class EinstellungenTests
         Assert.Equal("0.10", Wert("select version from einstellungen"))
     End Sub
 
-    ' J7: a test mail with the settings in the window; where no server listens the status shows
+    ' A test mail with the settings in the window; where no server listens the status shows
     ' the error.
     <Fact>
     Public Sub Testmail_mit_den_Einstellungen_im_Fenster()
@@ -84,7 +84,7 @@ Public Class EinstellungenTests
         Assert.Single(u.Mails())
     End Sub
 
-    ' J8: a new entry is checked, saved with its new ID and selected in the list.
+    ' A new entry is checked, saved with its new ID and selected in the list.
     <Fact>
     Public Sub Neuer_Eintrag_wird_geprueft_gespeichert_und_ausgewaehlt()
         f_einstellungen.backup_new_btn.PerformClick()
@@ -119,7 +119,7 @@ Public Class EinstellungenTests
         Assert.Equal(2L, Wert("select count(*) from Maintenance"))
     End Sub
 
-    ' J9: a double click on a row opens it with its radio buttons set, and the change is saved.
+    ' A double click on a row opens it with its radio buttons set, and the change is saved.
     <Fact>
     Public Sub Eintrag_bearbeiten_per_Doppelklick()
         Dim grid As DataGridView = f_einstellungen.Maintenance_datagridview
@@ -141,7 +141,7 @@ Public Class EinstellungenTests
         Assert.Equal("sa", dt.Rows(0).Item("SQL_User"))
     End Sub
 
-    ' J10: delete after the confirmation is answered Yes.
+    ' Delete after the confirmation is answered Yes.
     <Fact>
     Public Sub Eintrag_loeschen_nach_Bestaetigung()
         Dim c As New Class_einstellungen
@@ -152,7 +152,7 @@ Public Class EinstellungenTests
         Assert.Equal(0, f_einstellungen.Maintenance_datagridview.Rows.Count)
     End Sub
 
-    ' J11: the server's databases in the picker; Übernehmen fills Database.
+    ' The server's databases in the picker; Übernehmen fills Database.
     <Fact>
     Public Sub Datenbanken_ermitteln_und_uebernehmen()
         u.Datenbank("localhost", "Verkauf")

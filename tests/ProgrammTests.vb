@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class ProgrammTests
 
-    ' J1, J4, J5: countdown, the run over every active entry (one on another port, one without a
+    ' Countdown, the run over every active entry (one on another port, one without a
     ' server), one event log entry per row, the report mail, then the program closes itself.
     <Fact>
     Public Sub Lauf_wartet_jede_Datenbank_und_meldet_per_Mail()
@@ -43,7 +43,7 @@ Public Class ProgrammTests
         End Using
     End Sub
 
-    ' J2: without a settings database the program logs it and closes itself after 5 s; so it does,
+    ' Without a settings database the program logs it and closes itself after 5 s; so it does,
     ' without a message box, when the settings database holds no table einstellungen.
     <Fact>
     Public Sub Ohne_Einstellungsdatenbank_schliesst_das_Programm_nach_5_Sekunden()
@@ -60,7 +60,7 @@ Public Class ProgrammTests
         End Using
     End Sub
 
-    ' J3: Button1 cancels the countdown and starts it again.
+    ' Button1 cancels the countdown and starts it again.
     <Fact>
     Public Sub Button1_bricht_den_Countdown_ab_und_startet_ihn_neu()
         v_db_name = "x.mdb"

@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class RegelTests
 
-    ' J2: an unreadable settings database and one without an active entry stop the start.
+    ' An unreadable settings database and one without an active entry stop the start.
     <Fact>
     Public Sub Unlesbare_Datenbank_und_keine_aktiven_Eintraege()
         Using u As New Umgebung
